@@ -143,7 +143,7 @@ Module Global_vars
 
             strConvertToString = converter.GetString(convBytes)
             Dim strF As Tools.StrFunctions = New Tools.StrFunctions
-            strConvertToString = strF.Convert("", TM & SM & VM & FM & IM, strConvertToString)
+            strConvertToString = strF.Convert(Chr(4) & Chr(5) & Chr(6) & Chr(7), TM & SM & VM & FM & IM, strConvertToString)
         Catch ex As Exception
             WriteToLog("ERROR in ByteArrayToString Function: " & ex.Message, 10)
         End Try

@@ -347,9 +347,9 @@ Class DISIForm
                         .RowStyles.Add(New RowStyle With {.Height = hgt, .SizeType = SizeType.Absolute})
                         .Height = .RowCount * hgt
                     End If
-                    ' Any shown item whose position differs from its original view becomes Moved,
-                    ' whatever its earlier action.
-                    If IT.OrigView <> IT.View Then
+                    ' Any shown item whose position differs from its original view becomes Moved;
+                    ' an added image keeps Addition and goes out with its new view.
+                    If IT.OrigView <> IT.View And IT.Action <> ActionCode.Addition Then
                         IT.Action = ActionCode.Moved
                     End If
                     ' Records the panel the item is now shown in. Transfer submit compares this

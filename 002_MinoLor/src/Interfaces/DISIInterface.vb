@@ -130,12 +130,12 @@ Namespace Interfaces
         Dim MyReturn As String
 
         Global_vars.WriteToLog("In Execute", 10)
-        Global_vars.WriteToLog("Array Size: " + CStr(priv_message.Count), 10)
 
         MyReturn = "C"
         ' msg_set is raised only by the Msg setter, including via MsgStr and the message
         ' constructors.
         If msg_set Then
+            Global_vars.WriteToLog("Array Size: " + CStr(priv_message.Count), 10)
             Try
                 Dim myMessage As String = Global_vars.ByteArrayToString(priv_message)
                 MyReturn = ProcessDISIRecord(myMessage)

@@ -25,7 +25,7 @@ Public Class StrFunctionsTests
         Assert.Equal("1:2:5", f.Oconv(3725, "MTS"))
         Assert.Equal("", f.Oconv("", "MT"))
 
-        Dim joined As Byte() = f.JoinStringArray({"ab", "", "c"}, 254, Text.Encoding.ASCII)
+        Dim joined As Byte() = f.JoinStringArray({"ab", "", "c"}, 254, System.Text.Encoding.ASCII)
         Assert.Equal(New Byte() {97, 98, 254, 254, 99}, joined)
         Dim parts As List(Of Byte()) = f.SplitByteArray(joined, 254)
         Assert.Equal(3, parts.Count)

@@ -1,0 +1,76 @@
+Imports System.Drawing
+Imports System.IO
+Imports MinoLor.Interfaces
+
+Public Class DISIInterfaceTests
+    Private Const FM As Char = ChrW(254), VM As Char = ChrW(253), SM As Char = ChrW(252), TM As Char = ChrW(251)
+
+    Private Shared Function Sdk(store As String, mugshotIds As String, fileNumbers As String, names As String, bookNumbers As String) As Byte()
+        Return Message(ChrW(2) & "SDK" & VM & store & VM & "0" & VM & "ORI1" & VM & mugshotIds & FM & fileNumbers & FM & names & FM & bookNumbers & ChrW(3))
+    End Function
+
+    <Fact>
+    Public Sub OneBookingCaptureAndDeleteSubmitsBookAndDelete()
+        Dim dir As String = WorkFolder()
+        SaveImage(Path.Combine(dir, "store", "45", "IMG1.ORI1.12345.jpg"), Color.Blue)
+        SaveImage(Path.Combine(dir, "photo.jpg"), Color.Green)
+        Environment.SetEnvironmentVariable("CAPTURE_PHOTO_FILE", Path.Combine(dir, "photo.jpg"))
+        WhenOpen("DISIForm",
+                 Sub(f)
+                     Find(Of ComboBox)(f, "cmbView").SelectedItem = "Front"
+                     WhenOpen("Classification",
+                              Sub(c)
+                                  Find(Of ComboBox)(c, "cmbImageType").SelectedItem = "Face"
+                                  Find(Of ComboBox)(c, "cmbClassification").SelectedItem = "F"
+                                  Click(c, "bntSubmit")
+                              End Sub)
+                     Click(f, "AppendBnt")
+                     Dim panel As Control = Find(Of Control)(f, "ManagementPanel")
+                     Assert.Equal(2, panel.Controls.Count)
+                     MenuClick(panel.Controls("0"), "Delete")
+                     Click(f, "SubmitBnt")
+                 End Sub)
+
+        Dim reply As String = New DISIInterface With {.Msg = Sdk(Path.Combine(dir, "store"), "12345", "F100", "DOE, JOHN", "B100")}.Execute()
+
+        CheckSteps()
+        Dim commands As String() = reply.Substring(2).Split(SM)
+        Assert.Equal("C" & VM, reply.Substring(0, 2))
+        Assert.Equal("DISDKDEL" & TM & "{""BookNum"":""B100"",""ImageNames"":[""IMG1.ORI1.12345.jpg""]}", commands(0))
+        Assert.StartsWith("DISDKBOOK" & TM & "{""IDNumber"":""F100"",""BookId"":null,""BookNum"":""B100"",""Name"":""DOE, JOHN"",""ImageAction"":""Appending"",""NumberImages"":1,", commands(1))
+        Assert.Contains("""View"":1,""ImageType"":""Face"",""Classification"":""F""", commands(1))
+        Assert.Equal(2, commands.Length)
+    End Sub
+
+    <Fact>
+    Public Sub TwoBookingsPictureDraggedAcrossSubmitsTransfer()
+        Dim dir As String = WorkFolder()
+        SaveImage(Path.Combine(dir, "store", "45", "IMG1.ORI1.12345.jpg"), Color.Blue)
+        SaveImage(Path.Combine(dir, "store", "46", "IMG1.ORI1.12346.jpg"), Color.Red)
+        WhenOpen("DISIForm",
+                 Sub(f)
+                     Dim left As Control = Find(Of Control)(f, "TransferPanelLeft")
+                     Dim right As Control = Find(Of Control)(f, "TransferPanelRight")
+                     Drag(f, left.Controls("0"), right)
+                     Assert.Equal(0, left.Controls.Count)
+                     Assert.Equal(2, right.Controls.Count)
+                     Click(f, "bntTransferSubmit")
+                 End Sub)
+
+        Dim reply As String = New DISIInterface With {.Msg = Sdk(Path.Combine(dir, "store"), "12345" & SM & "12346", "F100" & VM & "F200", "DOE, JOHN" & VM & "ROE, JANE", "B100" & VM & "B200")}.Execute()
+
+        CheckSteps()
+        Assert.Equal("C" & VM & "DISDKTRANS" & TM & "{""FromBookNum"":""B100"",""ToBookNum"":""B200"",""ImageNames"":[""IMG1.ORI1.12345.jpg""],""IsNewFileSet"":false}", reply)
+    End Sub
+
+    ''' <summary>Drags a picture onto a panel: the press that starts the drag, then the drag over and the drop.</summary>
+    Private Shared Sub Drag(form As Form, picture As Control, target As Control)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        form.GetType().GetField("SourcePB", flags).SetValue(form, CInt(picture.Name))
+        form.GetType().GetField("SourcePanel", flags).SetValue(form, picture.Parent.Name)
+        Dim where As Point = target.PointToScreen(New Point(target.Width - 5, target.Height - 5))
+        Dim args As New DragEventArgs(New DataObject(picture), 1, where.X, where.Y, DragDropEffects.Move, DragDropEffects.Move)
+        GetType(Control).GetMethod("OnDragOver", flags).Invoke(target, {args})
+        GetType(Control).GetMethod("OnDragDrop", flags).Invoke(target, {args})
+    End Sub
+End Class

@@ -73,8 +73,11 @@ Friend Module Ui
         End Using
     End Sub
 
+    ''' <summary>Starts a stand-in program. Mono names a process after the runtime's file, so it runs on a copy of the runtime named after the program.</summary>
     Function StartProgram(name As String) As Process
-        Return Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name & ".exe"))
+        Dim runtime As String = Path.Combine(Path.GetTempPath(), name)
+        If Not File.Exists(runtime) Then File.Copy("/usr/bin/mono-sgen", runtime)
+        Return Process.Start(runtime, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name & ".exe"))
     End Function
 
     ''' <summary>Waits until a program is found, or not found, by its process name.</summary>

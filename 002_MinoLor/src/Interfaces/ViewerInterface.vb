@@ -947,7 +947,7 @@ ReportManualClose:
         End Function
 
         Private Function PrintReport() As String
-            Dim retstr As String = 0
+            Dim retstr As String = Nothing
             Dim DefaultPrinter As String
             Dim warnings() As Warning = Nothing
             m_streams = New List(Of Stream)()

@@ -63,6 +63,45 @@ Public Class DISIInterfaceTests
         Assert.Equal("C" & VM & "DISDKTRANS" & TM & "{""FromBookNum"":""B100"",""ToBookNum"":""B200"",""ImageNames"":[""IMG1.ORI1.12345.jpg""],""IsNewFileSet"":false}", reply)
     End Sub
 
+    <Fact>
+    Public Sub MoveForwardSubmitsTheNewViews()
+        Dim dir As String = WorkFolder()
+        SaveImage(Path.Combine(dir, "store", "45", "IMG1.ORI1.12345.jpg"), Color.Blue)
+        SaveImage(Path.Combine(dir, "store", "45", "IMG2.ORI1.12345.jpg"), Color.Red)
+        WhenOpen("DISIForm",
+                 Sub(f)
+                     MenuClick(Find(Of Control)(f, "ManagementPanel").Controls("0"), "Move Forward")
+                     Click(f, "SubmitBnt")
+                 End Sub)
+
+        Dim reply As String = New DISIInterface With {.Msg = Sdk(Path.Combine(dir, "store"), "12345", "F100", "DOE, JOHN", "B100")}.Execute()
+
+        CheckSteps()
+        Dim moved As String() = Directory.GetFiles(Path.Combine(dir, "store", "45")).Select(Function(p) Path.GetFileName(p)).Reverse().ToArray()
+        Assert.Equal("C" & VM & "DISDKRE" & TM & "{""BookNum"":""B100"",""ImageDetails"":[{""ImageName"":""" & moved(0) & """,""ViewNumber"":1},{""ImageName"":""" & moved(1) & """,""ViewNumber"":2}]}", reply)
+    End Sub
+
+    <Fact>
+    Public Sub SwapToABookingWithoutMugshotIdSubmitsBookAndDelete()
+        Dim dir As String = WorkFolder()
+        SaveImage(Path.Combine(dir, "store", "45", "IMG1.ORI1.12345.jpg"), Color.Blue)
+        WhenOpen("DISIForm",
+                 Sub(f)
+                     Click(f, "SwapBtn")
+                     Assert.Equal(0, Find(Of Control)(f, "TransferPanelLeft").Controls.Count)
+                     Assert.Equal(1, Find(Of Control)(f, "TransferPanelRight").Controls.Count)
+                     Click(f, "bntTransferSubmit")
+                 End Sub)
+
+        Dim reply As String = New DISIInterface With {.Msg = Sdk(Path.Combine(dir, "store"), "12345" & SM, "F100" & VM & "F200", "DOE, JOHN" & VM & "ROE, JANE", "B100" & VM & "B200")}.Execute()
+
+        CheckSteps()
+        Dim commands As String() = reply.Substring(2).Split(SM)
+        Assert.StartsWith("DISDKBOOK" & TM & "{""IDNumber"":""F200"",""BookId"":null,""BookNum"":""B200"",""Name"":""ROE, JANE"",", commands(0))
+        Assert.Contains("""ImageB64"":", commands(0))
+        Assert.Equal("DISDKDEL" & TM & "{""BookNum"":""B100"",""ImageNames"":[""IMG1.ORI1.12345.jpg""]}", commands(1))
+    End Sub
+
     ''' <summary>Drags a picture onto a panel: the press that starts the drag, then the drag over and the drop.</summary>
     Private Shared Sub Drag(form As Form, picture As Control, target As Control)
         Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance

@@ -594,7 +594,7 @@ Class DISIForm
         End If
 
         Dim pBox As PictureBox = CType(e.Data.GetData(GetType(PictureBox)), PictureBox)
-        If DestinationPB > -1 And DestinationPB <> SourcePB Then
+        If DestinationPB > -1 And (DestinationPB <> SourcePB Or DestinationPanel <> SourcePanel) Then
             Dim IT As New ImageItem
             IT = tInfo.Images.Item(SourcePB)
             If SourcePanel = DestinationPanel Then

@@ -615,6 +615,8 @@ Class DISIForm
                     tInfo.Images.RemoveAt(SourcePB + 1)
                 End If
             Else
+                ' Moved to the other panel, even where its view number stays the same.
+                IT.Action = ActionCode.Moved
                 dInfo.Images.Insert(DestinationPB, IT)
                 tInfo.Images.RemoveAt(SourcePB)
             End If

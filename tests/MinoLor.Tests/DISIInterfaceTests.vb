@@ -46,13 +46,16 @@ Public Class DISIInterfaceTests
     Public Sub TwoBookingsPictureDraggedAcrossSubmitsTransfer()
         Dim dir As String = WorkFolder()
         SaveImage(Path.Combine(dir, "store", "45", "IMG1.ORI1.12345.jpg"), Color.Blue)
+        SaveImage(Path.Combine(dir, "store", "45", "IMG2.ORI1.12345.jpg"), Color.Green)
         SaveImage(Path.Combine(dir, "store", "46", "IMG1.ORI1.12346.jpg"), Color.Red)
+        ' The second picture goes to the second place of the other panel: the same index and view.
+        Dim dragged As String = Path.GetFileName(Directory.GetFiles(Path.Combine(dir, "store", "45"))(1))
         WhenOpen("DISIForm",
                  Sub(f)
                      Dim left As Control = Find(Of Control)(f, "TransferPanelLeft")
                      Dim right As Control = Find(Of Control)(f, "TransferPanelRight")
-                     Drag(f, left.Controls("0"), right)
-                     Assert.Equal(0, left.Controls.Count)
+                     Drag(f, left.Controls("1"), right)
+                     Assert.Equal(1, left.Controls.Count)
                      Assert.Equal(2, right.Controls.Count)
                      Click(f, "bntTransferSubmit")
                  End Sub)
@@ -60,7 +63,7 @@ Public Class DISIInterfaceTests
         Dim reply As String = New DISIInterface With {.Msg = Sdk(Path.Combine(dir, "store"), "12345" & SM & "12346", "F100" & VM & "F200", "DOE, JOHN" & VM & "ROE, JANE", "B100" & VM & "B200")}.Execute()
 
         CheckSteps()
-        Assert.Equal("C" & VM & "DISDKTRANS" & TM & "{""FromBookNum"":""B100"",""ToBookNum"":""B200"",""ImageNames"":[""IMG1.ORI1.12345.jpg""],""IsNewFileSet"":false}", reply)
+        Assert.Equal("C" & VM & "DISDKTRANS" & TM & "{""FromBookNum"":""B100"",""ToBookNum"":""B200"",""ImageNames"":[""" & dragged & """],""IsNewFileSet"":false}", reply)
     End Sub
 
     <Fact>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' About box opened from RVForm: the title, version and copyright of this library.
+''' About box opened from RVForm: the title, version and copyright from My.Application.Info.
 ''' </summary>
 Public Class frmAbout
     Inherits System.Windows.Forms.Form

@@ -333,6 +333,10 @@ Class DISIForm
                 .RowCount = 2
                 .Height = .RowCount * hgt
             End If
+            ' Deleted items go last, so a picture's position among those shown is its index in
+            ' Images.
+            data.Images = data.Images.OrderBy(Function(x) x.Action = ActionCode.Deletion).ToList()
+            Dim lastShown As Integer = data.Images.FindLastIndex(Function(x) x.Action <> ActionCode.Deletion)
             For Each IT As ImageItem In data.Images
                 If IT.Action <> ActionCode.Deletion Then
                     imgIndx += 1
@@ -355,8 +359,8 @@ Class DISIForm
                     ' Records the panel the item is now shown in. Transfer submit compares this
                     ' with OrigPanel to tell a transfer from a rearrange.
                     IT.Panel = pcode
-                    ' The name holds this picture's position among non-deleted items. The menu and
-                    ' drag handlers parse it back with CInt as an index into Images.
+                    ' The name holds this picture's position, which the menu and drag handlers
+                    ' parse back with CInt as its index into Images.
                     Dim pBox = New PictureBox With {.Name = imgIndx, .BackgroundImage = IT.Image, .BackgroundImageLayout = ImageLayout.Stretch, .Dock = DockStyle.Fill}
                     Dim menuStrip = New ContextMenuStrip
                     ' Each picture gets its own menu built from the template's item texts.
@@ -370,7 +374,7 @@ Class DISIForm
                         If tsm.Text = "Move Back" And imgIndx = 0 Then
                             tsm.Enabled = False
                         End If
-                        If tsm.Text = "Move Forward" And imgIndx = data.Images.Count - 1 Then
+                        If tsm.Text = "Move Forward" And imgIndx = lastShown Then
                             tsm.Enabled = False
                         End If
                         menuStrip.Items.Add(tsm)

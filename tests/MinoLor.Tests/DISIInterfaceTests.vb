@@ -85,6 +85,29 @@ Public Class DISIInterfaceTests
     End Sub
 
     <Fact>
+    Public Sub AfterADeleteTheMenuActsOnThePictureClicked()
+        Dim dir As String = WorkFolder()
+        SaveImage(Path.Combine(dir, "store", "45", "IMG1.ORI1.12345.jpg"), Color.Blue)
+        SaveImage(Path.Combine(dir, "store", "45", "IMG2.ORI1.12345.jpg"), Color.Red)
+        SaveImage(Path.Combine(dir, "store", "45", "IMG3.ORI1.12345.jpg"), Color.Green)
+        Dim files As String() = Directory.GetFiles(Path.Combine(dir, "store", "45")).Select(Function(p) Path.GetFileName(p)).ToArray()
+        WhenOpen("DISIForm",
+                 Sub(f)
+                     Dim panel As Control = Find(Of Control)(f, "ManagementPanel")
+                     MenuClick(panel.Controls("0"), "Delete")
+                     Assert.False(panel.Controls("1").ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Move Forward").Enabled)
+                     MenuClick(panel.Controls("0"), "Move Forward")
+                     Click(f, "SubmitBnt")
+                 End Sub)
+
+        Dim reply As String = New DISIInterface With {.Msg = Sdk(Path.Combine(dir, "store"), "12345", "F100", "DOE, JOHN", "B100")}.Execute()
+
+        CheckSteps()
+        Assert.Equal("C" & VM & "DISDKDEL" & TM & "{""BookNum"":""B100"",""ImageNames"":[""" & files(0) & """]}" & SM &
+                     "DISDKRE" & TM & "{""BookNum"":""B100"",""ImageDetails"":[{""ImageName"":""" & files(2) & """,""ViewNumber"":1},{""ImageName"":""" & files(1) & """,""ViewNumber"":2}]}", reply)
+    End Sub
+
+    <Fact>
     Public Sub SwapToABookingWithoutMugshotIdSubmitsBookAndDelete()
         Dim dir As String = WorkFolder()
         SaveImage(Path.Combine(dir, "store", "45", "IMG1.ORI1.12345.jpg"), Color.Blue)

@@ -130,7 +130,9 @@ Partial Class Bio
             Application.DoEvents()
             ' A reply other than 0 or -1 ends the loop and the function returns Nothing.
             Select Case BioResult
-                Case = 0
+                ' Compared as text: Nothing would equal the number 0 and end the wait before the
+                ' control replies.
+                Case = "0"
                     WriteToLog("Delete completed successfully", 10)
                     Return "C" & VM & "ID: " & fileNo & " successfully deleted from Biometrics Database"
                 Case = -1
@@ -153,7 +155,7 @@ Partial Class Bio
         Do
             Application.DoEvents()
             Select Case BioResult
-                Case = 0
+                Case = "0"
                     WriteToLog("Change completed successfully", 10)
                     Return "C" & VM & "ID: " & fileno & " successfully changed in Biometrics Database"
                 Case = -1

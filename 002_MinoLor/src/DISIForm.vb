@@ -82,7 +82,7 @@ Class DISIForm
                 Dim CF As Classification = New Classification
 
                 ' GDI+ needs the source stream to stay open for the image's lifetime, so ms is not
-                ' disposed.
+                ' disposed. The kept image is decoded from a stream of its own.
                 Dim ms As MemoryStream = New MemoryStream(CR.Image)
                 CF.PictureBox1.BackgroundImage = Image.FromStream(ms)
                 CF.PictureBox1.BackgroundImageLayout = ImageLayout.Stretch
@@ -94,7 +94,7 @@ Class DISIForm
                     ' Appended at the end, so View is one past the current count, including
                     ' flagged items.
                     Dim IT As ImageItem = New ImageItem() With {
-                        .Image = Image.FromStream(ms),
+                        .Image = Image.FromStream(New MemoryStream(CR.Image)),
                         .ImageB64 = Convert.ToBase64String(CR.Image),
                         .Date = Now,
                         .View = mainData.Images.Count + 1,
@@ -576,7 +576,8 @@ Class DISIForm
             Catch ex As Exception
             End Try
 
-            PBox.BringToFront()
+            ' Only a picture is brought to the front; other data has none.
+            If PBox IsNot Nothing Then PBox.BringToFront()
         End If
         PBox = Nothing
 
@@ -695,6 +696,7 @@ Class DISIForm
 
             Dim fntHighLight As Font = New Font(MainTab.Font.Name, MainTab.Font.Size, FontStyle.Bold)
             e.Graphics.DrawString(tabPg.Text, fntHighLight, fntBrush2, tabArea, tabStringFmt)
+            fntHighLight.Dispose()
 
         Else
             e.Graphics.DrawString(tabPg.Text, e.Font, fntBrush, tabArea, tabStringFmt)

@@ -44,7 +44,7 @@ Module Global_vars
                         For Each fiL As FileInfo In dirInfo.GetFiles()
                             Dim writeT As Date = fiL.LastWriteTime
                             If Now > writeT.AddDays(30) Then
-                                If fiL.FullName <> LogFilePath & "\" & LogFileName And InStr(fiL.FullName, LogFileName) > 0 Then
+                                If fiL.FullName <> LogFilePath & "\" & LogFileName And fiL.Name Like "MinoLor_*.Log" Then
                                     fiL.Delete()
                                 End If
                             End If
@@ -124,7 +124,7 @@ Module Global_vars
         Try
             Dim converter As System.Text.ASCIIEncoding = New System.Text.ASCIIEncoding()
 
-            Dim convBytes(InArray.Count) As Byte
+            Dim convBytes(InArray.Count - 1) As Byte
             Dim j As Integer = -1
 
             For Each b As Byte In InArray
@@ -200,7 +200,7 @@ Module Global_vars
             Dim n As Integer = reader1.NumberOfPages
             For page As Integer = 1 To n
 
-                document.SetPageSize(reader1.GetPageSizeWithRotation(1))
+                document.SetPageSize(reader1.GetPageSizeWithRotation(page))
                 document.NewPage()
 
                 If page = 1 Then
@@ -218,6 +218,7 @@ Module Global_vars
                     cb.AddTemplate(importedPage, 1.0F, 0, 0, 1.0F, 0, 0)
                 End If
             Next
+            reader1.Close()
 
         Catch e As Exception
             Throw e
@@ -262,6 +263,9 @@ Module Global_vars
         Finally
             If Not IsNothing(pdfDoc) AndAlso pdfDoc.IsOpen Then
                 pdfDoc.Close()
+            End If
+            If Not IsNothing(pdfReader) Then
+                pdfReader.Close()
             End If
         End Try
     End Sub
@@ -424,6 +428,8 @@ Module Global_vars
                                     Next
                                     m_streams = m_streams
                                 End If
+                                ' The copies are already in m_Printstreams, so the printer makes one.
+                                .Copies = 1
 
                                 m_currentPrintPageIndex = 0
                                 printDoc.Print()
@@ -451,6 +457,8 @@ Module Global_vars
             Dim DestRect = New System.Drawing.Rectangle()
 
             Try
+                ' A page printed more than once shares its stream, so it is read from the start.
+                m_Printstreams(m_currentPrintPageIndex).Position = 0
                 pageImage = System.Drawing.Image.FromStream(m_Printstreams(m_currentPrintPageIndex))
                 Dim pWidth As Integer = ev.PageBounds.Width
                 Dim pHeight As Integer = ev.PageBounds.Height
@@ -461,16 +469,16 @@ Module Global_vars
                         Try
                             ev.Graphics.DrawImage(pageImage, DestRect)
                         Catch ex As Exception
-                            WriteToLog("Error drawing image, index " & m_currentPageIndex & ": " & ex.Message, 1)
+                            WriteToLog("Error drawing image, index " & m_currentPrintPageIndex & ": " & ex.Message, 1)
                         End Try
                     Catch ex As Exception
-                        WriteToLog("Error filling Rectangle, index " & m_currentPageIndex & ": " & ex.Message, 1)
+                        WriteToLog("Error filling Rectangle, index " & m_currentPrintPageIndex & ": " & ex.Message, 1)
                     End Try
                 Catch ex As Exception
-                    WriteToLog("Error creating Rectangle, index " & m_currentPageIndex & ": " & ex.Message, 1)
+                    WriteToLog("Error creating Rectangle, index " & m_currentPrintPageIndex & ": " & ex.Message, 1)
                 End Try
             Catch ex As Exception
-                WriteToLog("Error creating pageImage, index " & m_currentPageIndex & ": " & ex.Message, 1)
+                WriteToLog("Error creating pageImage, index " & m_currentPrintPageIndex & ": " & ex.Message, 1)
             End Try
             If Not IsNothing(pageImage) Then
                 pageImage.Dispose()

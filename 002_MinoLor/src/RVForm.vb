@@ -296,7 +296,7 @@ Friend Class RVForm
         End Try
 
 
-        If Int(CurrPageToolStripTextBox.Text) Then
+        If IsNumeric(CurrPageToolStripTextBox.Text) Then
             Dim maxPage As Integer = RVReportList.Count
 
             'Sanity checks
@@ -536,7 +536,7 @@ Friend Class RVForm
                         reader = New PdfReader(eMailPath)
                         sourceDocument = New Document(reader.GetPageSizeWithRotation(1))
                         reader.Close()
-                        pdfCopyProvider = New PdfCopy(sourceDocument, New System.IO.FileStream(eMailPath, FileMode.OpenOrCreate))
+                        pdfCopyProvider = New PdfCopy(sourceDocument, New System.IO.FileStream(eMailPath, FileMode.Create))
                         sourceDocument.Open()
 
                     End If
@@ -612,6 +612,8 @@ Friend Class RVForm
                 End If
             Next
             priv_emailFiles.Clear()
+            pb.Hide()
+            LclReportEmail.Dispose()
 
             Me.Enabled = True
         End Try
@@ -703,6 +705,7 @@ Friend Class RVForm
                 EmailLogOff(MAPISession1)
             Catch ex As Exception
                 WriteToLog("Mapi Email Error: " & ex.Message, 1)
+                EmailLogOff(MAPISession1)
                 TopMost = TmpTopMost
             End Try
 
@@ -927,7 +930,7 @@ Friend Class RVForm
                             reader = New PdfReader(saveDlg.FileName)
                             sourceDocument = New Document(reader.GetPageSizeWithRotation(1))
                             reader.Close()
-                            pdfCopyProvider = New PdfCopy(sourceDocument, New System.IO.FileStream(saveDlg.FileName, FileMode.OpenOrCreate))
+                            pdfCopyProvider = New PdfCopy(sourceDocument, New System.IO.FileStream(saveDlg.FileName, FileMode.Create))
                             sourceDocument.Open()
 
                         End If
@@ -988,6 +991,7 @@ Friend Class RVForm
             End Try
 
         End If
+        LclReportExport.Dispose()
         Me.Enabled = True
 
     End Sub

@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' Win32 declarations used by FormFunctions.
 ''' </summary>
 Module Support
-    Public Declare Function SetWindowPos Lib "user32" (ByVal hWnd As Long, ByVal hWndInsertAfter As Long, ByVal X As Long, ByVal Y As Long, ByVal cx As Long, ByVal cy As Long, ByVal wFlags As Long) As Long
+    Public Declare Function SetWindowPos Lib "user32" (ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
 
     Public Declare Function GetForegroundWindow Lib "user32.dll" () As IntPtr
     Public Declare Auto Function SetForegroundWindow Lib "user32.DLL" (ByVal hnd As IntPtr) As Integer

@@ -15,6 +15,8 @@ Public Class DISIInterfaceTests
         SaveImage(Path.Combine(dir, "store", "45", "IMG1.ORI1.12345.jpg"), Color.Blue)
         SaveImage(Path.Combine(dir, "photo.jpg"), Color.Green)
         Environment.SetEnvironmentVariable("CAPTURE_PHOTO_FILE", Path.Combine(dir, "photo.jpg"))
+        ' The JSON files go to c:\temp even where it is missing.
+        Directory.Delete(Path.Combine(dir, "c:", "temp"))
         WhenOpen("DISIForm",
                  Sub(f)
                      Find(Of ComboBox)(f, "cmbView").SelectedItem = "Front"
@@ -54,6 +56,9 @@ Public Class DISIInterfaceTests
                  Sub(f)
                      Dim left As Control = Find(Of Control)(f, "TransferPanelLeft")
                      Dim right As Control = Find(Of Control)(f, "TransferPanelRight")
+                     ' Text dragged over a panel is no picture and changes nothing.
+                     Dim text As New DragEventArgs(New DataObject("notes"), 1, 0, 0, DragDropEffects.All, DragDropEffects.None)
+                     GetType(Control).GetMethod("OnDragOver", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(right, {text})
                      Drag(f, left.Controls("1"), right)
                      Assert.Equal(1, left.Controls.Count)
                      Assert.Equal(2, right.Controls.Count)

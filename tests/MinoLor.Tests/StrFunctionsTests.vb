@@ -19,6 +19,7 @@ Public Class StrFunctionsTests
 
         Assert.Equal("xyc", f.Convert("ab", "xy", "abc"))
         Assert.Equal("bc", f.Convert("a", "", "abca"))
+        Assert.Equal("xbc", f.Convert("ab", "xb", "abc"))
 
         Assert.Equal("1/1/68", f.Oconv(1, "D2/"))
         Assert.Equal("1/1/1968", f.Oconv(1, "d4/"))
@@ -32,5 +33,8 @@ Public Class StrFunctionsTests
         Assert.Equal(New Byte() {97, 98}, parts(0))
         Assert.Empty(parts(1))
         Assert.Equal(New Byte() {99}, parts(2))
+        parts = f.SplitByteArray({254, 97}, 254)
+        Assert.Empty(parts(0))
+        Assert.Equal(New Byte() {97}, parts(1))
     End Sub
 End Class

@@ -3,7 +3,7 @@ Imports iTextSharp.text.pdf
 Imports MinoLor.Interfaces
 
 Public Class ViewerInterfaceTests
-    Private Const CR As Char = ChrW(13), SOH As Char = ChrW(1), IM As Char = ChrW(255), VM As Char = ChrW(253)
+    Private Const CR As Char = ChrW(13), SOH As Char = ChrW(1), EOT As Char = ChrW(4), IM As Char = ChrW(255), VM As Char = ChrW(253)
 
     ''' <summary>A report definition whose page shows each line.</summary>
     Private Shared Function Rdlc(ParamArray lines As String()) As String
@@ -15,7 +15,7 @@ Public Class ViewerInterfaceTests
     ''' <summary>The Booking report with two pages: report IDs, settings, definitions, image parms, execute parms.</summary>
     Private Shared Function Booking(Optional settings As String = "", Optional images As String = "", Optional execute As String = "") As Byte()
         Return Message(ChrW(2) & "Booking" & CR & "Temp1" & CR & "Temp2" & If(settings = "", "", CR & settings) & IM &
-                       Rdlc("Booking") & CR & Rdlc("Page one", "DOE, JOHN", "PHOTO1") & CR & Rdlc("Page two") & IM & images & IM & execute & ChrW(3))
+                       Rdlc("Booking") & CR & Rdlc("Page one", "DOE, JOHN", "PHOTO1", "PHOTO2") & CR & Rdlc("Page two") & IM & images & IM & execute & ChrW(3))
     End Function
 
     Private Shared Function Folder() As String
@@ -36,6 +36,8 @@ Public Class ViewerInterfaceTests
     <Fact>
     Public Sub SaveWritesOnePdfOfThePagesAndMergeAddsThemUp()
         Dim dir As String = Folder()
+        ' A merge over a longer file ends where the new PDF ends.
+        File.WriteAllText(Path.Combine(dir, "merged.pdf"), New String("x"c, 100000))
         Assert.Equal("C", New ViewerInterface With {.Msg = Booking(execute:="1" & CR & "PDF" & CR & "report.pdf" & CR & dir)}.Execute())
         Dim pages As String() = PageText(Path.Combine(dir, "report.pdf"))
         Assert.Equal(2, pages.Length)
@@ -47,16 +49,21 @@ Public Class ViewerInterfaceTests
         Dim report As String = Path.Combine(dir, "report.pdf")
         Assert.Equal("C", New ViewerInterface With {.ExecMode = ViewerInterface.ExecuteMode.MergePdf, .Msg = Message(ChrW(2) & report & SOH & report & CR & merged & ChrW(3))}.Execute())
         Assert.Equal(4, PageText(merged).Length)
+        Assert.EndsWith("%%EOF", File.ReadAllText(merged).TrimEnd())
     End Sub
 
     <Fact>
     Public Sub PhotosGoIntoTheReportDefinitions()
         Dim dir As String = Folder()
         SaveImage(Path.Combine(dir, "photos", "45", "12345.jpg"), Drawing.Color.Blue)
+        SaveImage(Path.Combine(dir, "photos", "46", "12346.jpg"), Drawing.Color.Red)
         Dim photo As String = Path.Combine(My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData, "Temp1.jpg").Replace("\", "/")
-        Dim reply As String = New ViewerInterface With {.Msg = Booking(images:="PHOTO1" & SOH & Path.Combine(dir, "photos") & SOH & "12345", execute:="1" & CR & "PDF" & CR & "report.pdf" & CR & dir)}.Execute()
+        ' Two photos on one page, each with its own folder and file name.
+        Dim folders As String = Path.Combine(dir, "photos") & EOT & Path.Combine(dir, "photos")
+        Dim reply As String = New ViewerInterface With {.Msg = Booking(images:="PHOTO1" & EOT & "PHOTO2" & SOH & folders & SOH & "12345" & EOT & "12346", execute:="1" & CR & "PDF" & CR & "report.pdf" & CR & dir)}.Execute()
         Assert.Equal("C", reply)
         Assert.Contains(Path.GetFileName(photo), PageText(Path.Combine(dir, "report.pdf"))(0))
+        Assert.Contains("Temp2.jpg", PageText(Path.Combine(dir, "report.pdf"))(0))
         Assert.False(File.Exists(photo))
     End Sub
 

@@ -105,8 +105,8 @@ Namespace Interfaces
         End Get
         Set(ByVal value As Integer)
             Global_vars.WriteToLog("Set Logging", 10)
-            ' Only this instance field changes; Global_vars.LogLevel is not touched.
             priv_logging = value
+            Global_vars.LogLevel = value
         End Set
     End Property
     <ComVisible(True)> Property LogFile As String
@@ -115,6 +115,7 @@ Namespace Interfaces
         End Get
         Set(ByVal value As String)
             priv_logfile = value
+            Global_vars.LogFileName = value
         End Set
     End Property
 #End Region
@@ -246,6 +247,8 @@ Namespace Interfaces
                         End While
 
                         Dim MessageStack As List(Of String) = New List(Of String)
+                        ' The commands are also written as JSON files to c:\temp, made here where it is missing.
+                        System.IO.Directory.CreateDirectory("c:/temp")
                         'Capture the Delete Image Object for Left Panel for remaining images
                         Global_vars.DI = pp.delObj
                         If Global_vars.DI.ImageNames.Count > 0 Then
@@ -381,10 +384,11 @@ Namespace Interfaces
                     Catch ex As Exception
                         Global_vars.WriteToLog("Exception: " & ex.Message, 10)
                         MsgBox("Exception: " & ex.Message)
+                        pp.Close()
                         Return "E" & Global_vars.VM & ex.Message
 
                     End Try
-                    ' Reached only on success; the Catch above returns before the form is closed.
+                    ' Reached only on success; the Catch above closes the form itself.
                     pp.Close()
                     pp = Nothing
                     Global_vars.II = Nothing

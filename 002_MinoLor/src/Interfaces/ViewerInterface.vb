@@ -355,8 +355,9 @@ Namespace Interfaces
             End If
             Try
                 If priv_execMode = ExecuteMode.View Then
-                    pb.Dispose()
-                    rvf.Dispose()
+                    ' Processing has usually disposed both already and set them to Nothing.
+                    pb?.Dispose()
+                    rvf?.Dispose()
                     pb = Nothing
                     rvf = Nothing
                 End If
@@ -669,7 +670,7 @@ Namespace Interfaces
                             pb.Dispose()
                             rvf = Nothing
                             pb = Nothing
-                        Case ExecuteMode.Save, ExecuteMode.Print
+                        Case ExecuteMode.Save, ExecuteMode.Print, ExecuteMode.PrintSave
                             WriteToLog("Dispose Local Report", 1)
                             lviewer.Dispose()
                             lviewer = Nothing
@@ -872,6 +873,8 @@ ReportManualClose:
                                 WriteToLog("Inner Message: " & inner.Message, 1)
                                 inner = inner.InnerException
                             Loop
+                            ' Closing the document releases the output file.
+                            If pdfDoc IsNot Nothing Then pdfDoc.Close()
                             Return "E" & VM & retstr
                         End Try
                         WriteToLog("Rendered byte count: " & bytes.Count & " for page: " & i + 1, 1)
@@ -888,7 +891,7 @@ ReportManualClose:
                             pdfDoc = New Document(reader.GetPageSizeWithRotation(1))
                             reader.Close()
                             WriteToLog("Create CopyProvider", 1)
-                            pdfcopyprov = New PdfCopy(pdfDoc, New FileStream(FullPath, FileMode.OpenOrCreate))
+                            pdfcopyprov = New PdfCopy(pdfDoc, New FileStream(FullPath, FileMode.Create))
                             WriteToLog("Open Document", 1)
                             pdfDoc.Open()
                         End If
@@ -980,6 +983,7 @@ ReportManualClose:
                     lviewer.Render("Image", devInfo, AddressOf CreateStream, warnings)
                 Catch e As Exception
                     WriteToLog("Error rending page: " & e.Message, 1)
+                    Return "E" & VM & "Error rending page: " & e.Message
                 End Try
 
             Next
@@ -1123,8 +1127,9 @@ ReportManualClose:
                             dataPoints = Split(page, recordDelim)
                             lineNo = Split(lineData(dataidx), recordDelim)
                             fileNames = Split(namesData(dataidx), recordDelim)
+                            ' lnidx follows folderPath through lineNo and its file names.
+                            Dim lnidx As Int32 = -1
                             For Each folderPath As String In lineNo
-                                Dim lnidx As Int32 = -1
                                 Dim nmidx As Int16 = -1
                                 If fileNames.GetUpperBound(0) > lnidx Then
                                     lnidx = lnidx + 1
@@ -1241,7 +1246,6 @@ ReportManualClose:
                                 bstr = Nothing
                                 estr = Nothing
                                 nmidx = 0
-                                lnidx = 0
                             Next
                         End If
                     Next
@@ -1303,7 +1307,7 @@ ReportManualClose:
                         pdfDoc = New Document(reader.GetPageSizeWithRotation(1))
                         reader.Close()
                         WriteToLog("Create CopyProvider", 1)
-                        pdfcopyprov = New PdfCopy(pdfDoc, New FileStream(destination, FileMode.OpenOrCreate))
+                        pdfcopyprov = New PdfCopy(pdfDoc, New FileStream(destination, FileMode.Create))
                         WriteToLog("Open Document", 1)
                         pdfDoc.Open()
                     End If

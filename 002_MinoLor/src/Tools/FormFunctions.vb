@@ -39,7 +39,8 @@ Public Class FormFunctions
         lngFlags = SWP_NOMOVE Or SWP_NOSIZE
         ' The zero position and size are ignored because SWP_NOMOVE and SWP_NOSIZE are set.
         lngRetVal = SetWindowPos(Form.hWnd, HWND_TOPMOST, 0, 0, 0, 0, lngFlags)
-        StayOnTop = True
+        ' SetWindowPos returns zero when it fails.
+        StayOnTop = (lngRetVal <> 0)
     End Function
     ' Returns True if hWnd is a valid window handle that is not minimized,
     ' i.e. iconic.
@@ -59,7 +60,8 @@ Public Class FormFunctions
     Public Function ForceForegroundWindowAlt(ByVal hWnd As IntPtr) As Boolean
         If (hWnd = GetForegroundWindow()) Then Return True
 
-        Dim fg As IntPtr = GetForegroundWindow()
+        ' The thread of the foreground window, compared with and attached to the thread of hWnd.
+        Dim fg As IntPtr = GetWindowThreadProcessId(GetForegroundWindow(), Nothing)
         Dim fgpid As IntPtr = GetWindowThreadProcessId(hWnd, Nothing)
         Dim success As Integer
 

@@ -22,6 +22,8 @@ Public Class StrFunctions
             For Index = 1 To Len(OrigChars)
                 OrigChar = Mid(OrigChars, Index, 1)
                 ReplaceChar = Mid(ReplaceChars, Index, 1)
+                ' A character replaced by itself is left as it is; replacing it would never end.
+                If ReplaceChar = OrigChar Then Continue For
                 Do While InStr(Convert, OrigChar) <> 0
                     WorkStrPos = InStr(Convert, OrigChar)
                     If Mid(Convert, WorkStrPos, 1) = OrigChar Then
@@ -224,14 +226,15 @@ Public Class StrFunctions
         Do
             ' CByte throws unless delim is 0 to 255.
             thismarker = Array.IndexOf(Source, CByte(delim), PrevMarker)
-            If thismarker < 1 Then
+            If thismarker < 0 Then
                 ' With no further delimiter, the rest of Source becomes the last piece and the
                 ' loop stops.
                 thismarker = Source.Length
                 lastrun = True
             End If
 
-            If thismarker > 0 Then
+            ' A delimiter at index 0 gives an empty first piece; an empty Source gives none.
+            If Source.Length > 0 Then
                 ReDim writearray(0 To thismarker - 1 - PrevMarker)
                 Array.Copy(Source, PrevMarker, writearray, 0, writearray.Length)
                 ' Skips the delimiter byte itself.

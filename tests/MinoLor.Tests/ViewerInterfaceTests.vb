@@ -67,16 +67,32 @@ Public Class ViewerInterfaceTests
         Assert.False(File.Exists(photo))
     End Sub
 
-    <Fact>
-    Public Sub PrintGoesToTheNamedPrinterOrRepliesNotFound()
-        Dim printed As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim before As Integer = If(Directory.Exists(printed), Directory.GetFiles(printed).Length, 0)
-        Assert.Equal("C", New ViewerInterface With {.Printer = "PDF", .Msg = Booking()}.Execute())
+    Private Shared ReadOnly Printed As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+
+    Private Shared Function PrintedCount() As Integer
+        Return If(Directory.Exists(Printed), Directory.GetFiles(Printed).Length, 0)
+    End Function
+
+    ''' <summary>Waits for the PDF printer's next file and returns its page count.</summary>
+    Private Shared Function PagesPrinted(before As Integer) As Integer
         Dim until As DateTime = Now.AddSeconds(60)
-        While (Not Directory.Exists(printed) OrElse Directory.GetFiles(printed).Length = before) AndAlso Now < until
+        While PrintedCount() = before AndAlso Now < until
             Threading.Thread.Sleep(500)
         End While
-        Assert.True(Directory.GetFiles(printed).Length > before)
+        Threading.Thread.Sleep(1000)
+        Dim reader As New PdfReader(New DirectoryInfo(Printed).GetFiles().OrderBy(Function(f) f.LastWriteTime).Last().FullName)
+        Try
+            Return reader.NumberOfPages
+        Finally
+            reader.Close()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub PrintGoesToTheNamedPrinterOrRepliesNotFound()
+        Dim before As Integer = PrintedCount()
+        Assert.Equal("C", New ViewerInterface With {.Printer = "PDF", .Msg = Booking()}.Execute())
+        Assert.Equal(2, PagesPrinted(before))
 
         Assert.Equal("E" & VM & "NO SUCH PRINTER NOT Found.", New ViewerInterface With {.Msg = Booking(settings:="0" & SOH & "0" & SOH & "No Such Printer")}.Execute())
     End Sub
@@ -92,17 +108,29 @@ Public Class ViewerInterfaceTests
                      pages.Add(menu.Items("CurrPageToolStripTextBox").Text & menu.Items("PageRangeToolStripTextBox").Text)
                      menu.Items("NextToolStripMenuItem").PerformClick()
                      pages.Add(menu.Items("CurrPageToolStripTextBox").Text & menu.Items("PageRangeToolStripTextBox").Text)
+                     ' The print dialog: two copies.
+                     WhenOpen("", Sub(d)
+                                      Descendants(d).OfType(Of NumericUpDown)().Single().Value = 2
+                                      Descendants(d).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                  End Sub)
+                     menu.Items("PrintToolStripMenuItem").PerformClick()
                      menu.Items("EmailStripMenuItem").PerformClick()
                      f.Close()
                  End Sub)
 
+        Dim before As Integer = PrintedCount()
         Assert.Equal("C", New ViewerInterface With {.Msg = Booking()}.Execute())
 
         CheckSteps()
         Assert.Equal({"1 of 2", "2 of 2"}, pages)
         Dim sent As String = Directory.GetDirectories(outbox).Single()
         Assert.Equal(2, PageText(Path.Combine(sent, "Booking.pdf")).Length)
+        Assert.Equal(4, PagesPrinted(before))
     End Sub
+
+    Private Shared Function Descendants(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Descendants(x)))
+    End Function
 
     <Fact>
     Public Sub MessageWithoutFramingIsBad()

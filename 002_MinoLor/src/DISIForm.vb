@@ -67,10 +67,6 @@ Class DISIForm
 
         Dim CR As CaptureResult = New CaptureResult
         Try
-            ' Grab the location of the calling .exe so we can create a reference to a Temp.txt file path
-            Dim strExeFilePath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
-            ' Create a reference to the Temp.txt file
-            Dim strTmpPath As String = System.IO.Path.GetTempPath()
             ' Call the capture PhotoCapture application
             CR = Global.Capture.SDK.SDK.CapturePhoto(captureMode, mainData.IDNumber, mview, False)
         Catch ex As Exception

@@ -122,7 +122,6 @@ Public Class StrFunctions
     Public Function Oconv(ByVal IntDate As Object, ByVal Conv As String) As String
 
         Dim TempDate As DateTime
-        Dim TempTime As Short
         Dim Hours As Short
         Dim Minutes As Short
         Dim seconds As Short
@@ -253,7 +252,6 @@ Public Class StrFunctions
     ''' array.
     ''' </summary>
     Public Function JoinStringArray(ByRef Source() As String, ByVal delim As Integer, ByRef enc As System.Text.Encoding) As Byte()
-        Dim DelimCounter As Integer
         Dim DelimIncrement As Integer
         Dim tmparray(-1), tmparray2(-1) As Byte
         Dim DestCounter As Integer

@@ -129,13 +129,13 @@ Module Global_vars
 
             For Each b As Byte In InArray
                 j += 1
-                If b = 254 Then
+                If b = _FM Then
                     b = 7
-                ElseIf b = 253 Then
+                ElseIf b = _VM Then
                     b = 6
-                ElseIf b = 252 Then
+                ElseIf b = _SM Then
                     b = 5
-                ElseIf b = 251 Then
+                ElseIf b = _TM Then
                     b = 4
                 End If
                 convBytes(j) = b

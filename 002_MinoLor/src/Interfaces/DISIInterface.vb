@@ -215,8 +215,8 @@ Namespace Interfaces
                         pp.mugshotId = Split(sf.Remove(PIPESettings, Global_vars.VM), Global_vars.SM)
 
                         'Format of 'buffer' will be fileNumber|nameDesc|bookNumbers
-                        Dim array As String() = Split(buffer, Chr(254))
-                        ' Split on Chr(254) must yield at least three parts. Fewer raises an index
+                        Dim array As String() = Split(buffer, Global_vars.FM)
+                        ' Split on FM must yield at least three parts. Fewer raises an index
                         ' exception, which the Catch below returns as an "E" reply.
                         pp.fileNumber = Split(array(0), Global_vars.VM)
                         pp.nameDesc = Split(array(1), Global_vars.VM)

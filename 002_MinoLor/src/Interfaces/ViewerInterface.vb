@@ -394,7 +394,7 @@ Namespace Interfaces
                     retstr = "E" & VM & PossibleError
                     WriteToLog(PossibleError, 1)
                 Else
-                    If Array.IndexOf(dbuffer, CByte(254)) > 0 Then
+                    If Array.IndexOf(dbuffer, CByte(_FM)) > 0 Then
                         _recordDelim = _TM
                         recordDelim = TM
                         _pageDelim = _SM

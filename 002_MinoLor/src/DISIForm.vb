@@ -567,7 +567,7 @@ Class DISIForm
         If (ptIndex.X > -1 And ptIndex.Y > -1) Then
             Try
                 ' An empty cell throws here, and the catch leaves DestinationPB at its last value.
-                DestinationPB = CInt(CType(CType(sender, TableLayoutPanel).GetControlFromPosition(ptIndex.X, ptIndex.Y), PictureBox).Name)
+                DestinationPB = CInt(CType(sender, TableLayoutPanel).GetControlFromPosition(ptIndex.X, ptIndex.Y).Name)
                 DestinationPanel = CType(sender, TableLayoutPanel).Name
             Catch ex As Exception
             End Try

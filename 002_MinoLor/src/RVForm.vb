@@ -176,7 +176,7 @@ Friend Class RVForm
         Me.Show()
         ReportViewer1.Reset()
 
-        CType(ReportViewer1.LocalReport, Report).DisplayName = ReportName
+        ReportViewer1.LocalReport.DisplayName = ReportName
 
         ReportViewer1.ZoomMode = priv_zoomMode
         ReportViewer1.ZoomPercent = priv_zoomPercent
@@ -187,11 +187,11 @@ Friend Class RVForm
         ReportViewer1.Show()
         ' The first page always comes from RVReportList item 0, so the list must hold at least one
         ' report definition.
-        CType(ReportViewer1.LocalReport, Report).LoadReportDefinition(New System.IO.MemoryStream(RVReportList.Item(0)))
+        ReportViewer1.LocalReport.LoadReportDefinition(New System.IO.MemoryStream(RVReportList.Item(0)))
         ReportViewer1.RefreshReport()
         'Set the viewers for the batches
 
-        CType(ReportViewer2.LocalReport, Report).DisplayName = ReportName
+        ReportViewer2.LocalReport.DisplayName = ReportName
         ReportViewer2.ZoomMode = priv_zoomMode
         ReportViewer2.ZoomPercent = priv_zoomPercent
         ReportViewer2.LocalReport.EnableExternalImages = True
@@ -336,18 +336,18 @@ Friend Class RVForm
                     ReportViewer2.ZoomMode = priv_zoomMode
                     ReportViewer2.ZoomPercent = priv_zoomPercent
 
-                    CType(ReportViewer2.LocalReport, Report).DisplayName = ReportName
+                    ReportViewer2.LocalReport.DisplayName = ReportName
                     ReportViewer2.LocalReport.EnableExternalImages = True
-                    CType(ReportViewer2.LocalReport, Report).LoadReportDefinition(New System.IO.MemoryStream(RVReportList.Item(CurrPageToolStripTextBox.Text - 1)))
+                    ReportViewer2.LocalReport.LoadReportDefinition(New System.IO.MemoryStream(RVReportList.Item(CurrPageToolStripTextBox.Text - 1)))
                     ReportViewer2.RefreshReport()    'Load the reports
                 Else
                     ReportViewer1.Reset()
                     ReportViewer1.ZoomMode = priv_zoomMode
                     ReportViewer1.ZoomPercent = priv_zoomPercent
 
-                    CType(ReportViewer1.LocalReport, Report).DisplayName = ReportName
+                    ReportViewer1.LocalReport.DisplayName = ReportName
                     ReportViewer1.LocalReport.EnableExternalImages = True
-                    CType(ReportViewer1.LocalReport, Report).LoadReportDefinition(New System.IO.MemoryStream(RVReportList.Item(CurrPageToolStripTextBox.Text - 1)))
+                    ReportViewer1.LocalReport.LoadReportDefinition(New System.IO.MemoryStream(RVReportList.Item(CurrPageToolStripTextBox.Text - 1)))
                     ReportViewer1.RefreshReport()    'Load the reports
                 End If
 
@@ -393,7 +393,7 @@ Friend Class RVForm
         Dim eMailPath As String = My.Computer.FileSystem.SpecialDirectories.Temp         'This is the folder path where what is left becomes the email attachment
 
         LclReportEmail.EnableExternalImages = True
-        CType(LclReportEmail, Report).DisplayName = ReportName
+        LclReportEmail.DisplayName = ReportName
 
         'Set page to landscape
         If ReportViewer1.LocalReport.GetDefaultPageSettings.IsLandscape Then
@@ -520,8 +520,8 @@ Friend Class RVForm
                     Catch ex As Exception
 
                     End Try
-                    CType(LclReportEmail, Report).LoadReportDefinition(New System.IO.MemoryStream(bts))
-                    bytes = CType(LclReportEmail, Report).Render("PDF", devInfo, mimeTyp, encd, fnExt,
+                    LclReportEmail.LoadReportDefinition(New System.IO.MemoryStream(bts))
+                    bytes = LclReportEmail.Render("PDF", devInfo, mimeTyp, encd, fnExt,
                                   streamIds, warnings)
 
 
@@ -777,13 +777,13 @@ Friend Class RVForm
         Me.Enabled = False
         Dim LclReportExport As LocalReport = New LocalReport
         LclReportExport.EnableExternalImages = True
-        CType(LclReportExport, Report).DisplayName = ReportName
+        LclReportExport.DisplayName = ReportName
 
         Dim saveDlg As SaveFileDialog = New SaveFileDialog()
         saveDlg.Filter = "PDF Document|*.pdf"
         saveDlg.Title = "Save PDF File"
         Dim RptNm As New StringBuilder()
-        RptNm.Append(CType(LclReportExport, Report).DisplayName)
+        RptNm.Append(LclReportExport.DisplayName)
         RptNm.Replace("/", "_")
         ' The dialog opens with the report name as the file name, with "/" swapped so it is a
         ' valid file name.
@@ -915,8 +915,8 @@ Friend Class RVForm
 
                         End Try
 
-                        CType(LclReportExport, Report).LoadReportDefinition(New System.IO.MemoryStream(bts))
-                        bytes = CType(LclReportExport, Report).Render("PDF", devInfo, mimeTyp, encd, fnExt,
+                        LclReportExport.LoadReportDefinition(New System.IO.MemoryStream(bts))
+                        bytes = LclReportExport.Render("PDF", devInfo, mimeTyp, encd, fnExt,
                                   streamIds, warnings)
 
 
@@ -1004,7 +1004,7 @@ Friend Class RVForm
         Dim tpTop As Boolean = TopMost
 
         Dim LclReportPrint As LocalReport = New LocalReport
-        CType(LclReportPrint, Report).DisplayName = ReportName
+        LclReportPrint.DisplayName = ReportName
 
         LclReportPrint.EnableExternalImages = True
 
@@ -1106,7 +1106,7 @@ Friend Class RVForm
 
             End Try
 
-            CType(LclReportPrint, Report).LoadReportDefinition(New System.IO.MemoryStream(bts))
+            LclReportPrint.LoadReportDefinition(New System.IO.MemoryStream(bts))
 
 
             Try

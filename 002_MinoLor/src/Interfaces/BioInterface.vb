@@ -137,7 +137,7 @@ Namespace Interfaces
                 Return "E" & VM & "ERROR: No Message Received"
             End If
             Dim XBuf As String, XFil As String
-            Dim str As Boolean = True
+            Dim registered As Boolean = True
             Dim sf As StrFunctions = New StrFunctions
             ' Cleared before CheckDB so the timeout checked for "C" belongs only to this request.
             RequestTimedOut = False
@@ -185,11 +185,11 @@ Namespace Interfaces
                     XBuf = sf.Remove(buffer, FM)
                     fileNo = sf.Remove(XBuf, VM)
                     nfileNo = sf.Remove(XBuf, VM)
-                    str = True
-                    ' With an empty ID, str stays True: "A" and "E" then skip enrolling, and the
+                    registered = True
+                    ' With an empty ID, registered stays True: "A" and "E" then skip enrolling, and the
                     ' other commands fail their length check.
                     If fileNo <> "" Then
-                        str = BioForm.CheckDB(fileNo)
+                        registered = BioForm.CheckDB(fileNo)
                     End If
                     ' Cleared before any command so an earlier result cannot be read as this
                     ' one's.
@@ -198,7 +198,7 @@ Namespace Interfaces
                         Case "H"
                             ' True is -1 as an Integer, so this bitwise And yields the ID length
                             ' itself: non-zero only when the ID exists and is non-empty.
-                            If str And Len(fileNo) Then
+                            If registered And Len(fileNo) Then
                                 If Len(nfileNo) Then
                                     Return BioForm.DoChange(fileNo, nfileNo)
                                 Else
@@ -208,19 +208,19 @@ Namespace Interfaces
                                 Return "C" & VM & "ID: " & fileNo & " does NOT exist in Biometrics Database"
                             End If
                         Case "D"
-                            If str And Len(fileNo) Then
+                            If registered And Len(fileNo) Then
                                 Return BioForm.DoDelete(fileNo)
                             Else
                                 Return "C" & VM & "ID: " & fileNo & " does NOT exist in Biometrics Database"
                             End If
                         Case "U"
-                            If str And Len(fileNo) Then
+                            If registered And Len(fileNo) Then
                                 Return BioForm.DoUpdate(fileNo)
                             Else
                                 Return "C" & VM & "ID: " & fileNo & " does NOT exist in Biometrics Database"
                             End If
                         Case "C"
-                            If str And Len(fileNo) Then
+                            If registered And Len(fileNo) Then
                                 Return "C" & VM & "ID: " & fileNo & " does exist in Biometrics Database"
                             Else
                                 If RequestTimedOut Then
@@ -232,13 +232,13 @@ Namespace Interfaces
                         Case "A"
                             ' "A" and "E" both enroll only an ID that is not already stored; when
                             ' it exists, "A" answers a bare "C" and "E" answers with a message.
-                            If fileNo <> "" And Not str Then
+                            If fileNo <> "" And Not registered Then
                                 Return BioForm.DoEnroll(fileNo)
                             Else
                                 Return "C"
                             End If
                         Case "E"
-                            If fileNo <> "" And Not str Then
+                            If fileNo <> "" And Not registered Then
                                 Return BioForm.DoEnroll(fileNo)
                             Else
                                 Return "C" & VM & "ID: " & fileNo & " already exists in Biometrics Database"

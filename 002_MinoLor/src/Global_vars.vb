@@ -409,7 +409,6 @@ Module Global_vars
                                                 m_Printstreams.Add(stream)
                                             End If
                                         Next
-                                        m_streams = m_streams
                                     Next
 
                                 Else
@@ -426,7 +425,6 @@ Module Global_vars
                                             End If
                                         Next
                                     Next
-                                    m_streams = m_streams
                                 End If
                                 ' The copies are already in m_Printstreams, so the printer makes one.
                                 .Copies = 1

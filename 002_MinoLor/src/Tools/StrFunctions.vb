@@ -31,7 +31,6 @@ Public Class StrFunctions
                     End If
                 Loop
             Next Index
-            Convert = Convert
         End If
     End Function
     ''' <summary>
@@ -107,7 +106,6 @@ Public Class StrFunctions
         If nCount > 0 Then
             GetPath = Mid(rsFileName, 1, nCount - 1) 'removes last slash
         End If
-        GetPath = GetPath
     End Function
     ''' <summary>
     ''' Inserts the fields at indexes 0, 1, ..., ahead of any items already in A1; always returns 0.
